@@ -135,6 +135,8 @@ Module modDefine
     Public Const MSG_COMPLETE_DWM_03N As Short = 122S
     Public Const MSG_COMPLETE_DWR_S03D As Short = 123S
 
+    Public Const FRM_SEL_CANCEL As Short = 2S
+
     Public Const CHANNEL_PLAN As Short = 4S
     Public Const CHANNEL_PLAN_RX1 As Short = 5S
     Public Const CHANNEL_PLAN_RX2 As Short = 6S
@@ -180,6 +182,19 @@ Module modDefine
     Public Const KIND_DWR_P01DN As Short = 12S
     Public Const KIND_DWM_03N As Short = 13S
     Public Const KIND_DWR_S03D As Short = 14S
+
+    ''' <summary>
+    ''' Compared with TargetType in modMsg. Same numbers as the TARGET_ constants with the same
+    ''' suffix.
+    ''' </summary>
+    Public Const MODEL_DWT_B01 As Short = 1S
+    Public Const MODEL_DWR_S01D As Short = 2S
+    Public Const MODEL_DWT_P01 As Short = 3S
+    Public Const MODEL_DWM_01 As Short = 4S
+    Public Const MODEL_DWR_S02D As Short = 7S
+    Public Const MODEL_DWM_02 As Short = 8S
+    Public Const MODEL_DWR_P01DN As Short = 12S
+    Public Const MODEL_DWR_S03D As Short = 14S
 
     Public Const STR_DWT_B01 As String = "DWT-B01"
     Public Const STR_DWR_S01D As String = "DWR-S01D"
@@ -345,6 +360,16 @@ Module modDefine
     Public Const CH_PLAN_1_2M As Short = 112S
     Public Const CH_PLAN_1_2H As Short = 113S
 
+    ''' <summary>
+    ''' Destination bytes that CheckDestination_V2 knows; each equals the CH_PLAN_ code with the
+    ''' same suffix.
+    ''' </summary>
+    Public Const MODEL_WL_V2 As Short = 101S
+    Public Const MODEL_WM_V2 As Short = 105S
+    Public Const MODEL_WH_V2 As Short = 110S
+    Public Const MODEL_1_2G_V2 As Short = 114S
+    Public Const MODEL_JB_V2 As Short = 3S
+
     Public Const STYLE_BLOCKS As Integer = 1
     Public Const STYLE_CONTINUOUTS As Integer = 2
     Public Const STYLE_MARQUEE As Integer = 3
@@ -355,6 +380,11 @@ Module modDefine
     ''' </summary>
     Public Const EEP_CH_PLAN_ADR As Integer = &H200
     Public Const EEP_CH_PLAN_ADR_DWR_S03D As Integer = &H600
+    ''' <summary>
+    ''' The EEPROM page that holds the addresses of the destination bytes as 16-bit words, ended
+    ''' by &amp;HFFFF.
+    ''' </summary>
+    Public Const FIX_DESTINATION_ADR As Integer = &H100
 
     Public Const CMD_TX_READ_EEPROM_PAGE As Byte = 9
     Public Const CMD_RX1_READ_EEPROM_PAGE As Byte = 29
