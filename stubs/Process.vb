@@ -2,7 +2,7 @@ Namespace Global.System.Diagnostics
     ''' <summary>
     ''' Stand-in for the two calls of System.dll's Process that PrevInstance makes. Under Mono another
     ''' copy of the updater is named after the runtime (mono-sgen), not after the program as on
-    ''' Windows, so a copy is told by the program file on its command line.
+    ''' Windows, so a copy is told by its command line: the runtime and the program file.
     ''' </summary>
     Public Class Process
         Public ReadOnly Property ProcessName As String
@@ -25,7 +25,9 @@ Namespace Global.System.Diagnostics
                 End If
                 Try
                     Dim args() As String = IO.File.ReadAllText(IO.Path.Combine(folder, "cmdline")).Split(ChrW(0))
-                    If Array.Exists(args, Function(a) IO.Path.GetFileName(a) = processName & ".exe") Then
+                    ' The runtime running the program file: a shell that names the file is no copy.
+                    If IO.Path.GetFileName(args(0)).StartsWith("mono") AndAlso
+                            Array.Exists(args, Function(a) IO.Path.GetFileName(a) = processName & ".exe") Then
                         found.Add(New Process(processName))
                     End If
                 Catch ex As Exception
