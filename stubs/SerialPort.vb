@@ -31,10 +31,9 @@ Namespace Global.System.IO.Ports
             If unit IsNot Nothing Then
                 Throw New InvalidOperationException("The port is already open.")
             End If
-            If PortName <> Global.DWR_S03D_Updater_for_User.StandInReceiver.PORT_NAME Then
-                Throw New IOException("The port '" & PortName & "' does not exist.")
+            If PortName = Global.DWR_S03D_Updater_for_User.StandInReceiver.PORT_NAME Then
+                unit = Global.DWR_S03D_Updater_for_User.StandInReceiver.Attached()
             End If
-            unit = Global.DWR_S03D_Updater_for_User.StandInReceiver.Attached()
             If unit Is Nothing Then
                 Throw New IOException("The port '" & PortName & "' does not exist.")
             End If
