@@ -1,5 +1,5 @@
 ''' <summary>
-''' The serial requests to the unit, as ../shared/PROTOCOL.md fixes them: one frame a request, and
+''' The serial requests to the unit: one frame a request, and
 ''' an answer of ACK or NAK, the data on ACK, then CR.
 ''' </summary>
 Module modCommand

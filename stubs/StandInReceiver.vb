@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Stand-in for the unit, a receiver of target 14 on USB serial, which is not here. It answers
-''' ../shared/PROTOCOL.md from its own EEPROM and application flash, in application mode or in its
+''' the serial requests from its own EEPROM and application flash, in application mode or in its
 ''' boot loader. It is attached while the environment variable STANDIN_RECEIVER is set; the value
 ''' is its destination byte.
 ''' </summary>
