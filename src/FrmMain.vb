@@ -20,13 +20,15 @@ Public Class FrmMain
 
     ''' <summary>
     ''' Finds the unit's port, reads its destination, then rewrites the main CPU. The port is
-    ''' closed before the result is shown.
+    ''' closed before the result is shown. The button is off meanwhile, since the waits for the
+    ''' unit let clicks through.
     ''' </summary>
     Private Sub BtnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUpdate.Click
         Dim readAdr() As Integer = Nothing
         Dim intMsg As Short
         Dim te As Boolean
 
+        BtnUpdate.Enabled = False
         If GetUseComNo(Target, strSelectComPort) = False OrElse GetDestination(strSelectComPort, readAdr) = False Then
             intMsg = MSG_ERR_CONNECT
         Else
@@ -52,6 +54,7 @@ Public Class FrmMain
         SubMsg(intMsg, "")
         InitProgressBar()
         InitProgressBarMsg()
+        BtnUpdate.Enabled = True
     End Sub
 
     ''' <summary>

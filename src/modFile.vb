@@ -268,8 +268,8 @@ Read_Resource_CPU_Err:
         Dim i As Integer = 0
 
         Data = My.Resources.Resource1.DWR_S03D_FPGA_201005A
-        ' Allocates Length \ 256 + 1 entries.
-        ReDim FlashRom((Data.Length \ 256))
+        ' Allocates one entry for each started 256 byte page.
+        ReDim FlashRom((Data.Length + 255) \ 256 - 1)
         For i1 As Integer = 0 To UBound(FlashRom)
             FlashRom(i1).Initialize()
         Next
@@ -319,14 +319,15 @@ Read_Resource_FPGA_RPD_Err:
 
     ''' <summary>
     ''' Returns the next line feed terminated line in pTmp and moves the 1-based pStartIndex past
-    ''' the line feed. Returns True when no line feed remains, so text after the last line feed is
-    ''' never returned. pBackGetSize is the line length plus one, e.g. 11 characters give 12.
+    ''' the line feed; text after the last line feed is returned as the last line. Returns True when
+    ''' no text remains. pBackGetSize is the line length plus one, e.g. 11 characters give 12.
     ''' </summary>
     Private Function IsReadComplete(ByRef pStrRsrc As String, ByRef pTmp As String, ByRef pStartIndex As Long, ByRef pBackGetSize As Long) As Boolean
         Dim pos As Long
         Dim res As Boolean
 
         pos = InStr(CInt(pStartIndex), pStrRsrc, ControlChars.Lf, CompareMethod.Text)
+        If pos = 0 And pStartIndex <= Len(pStrRsrc) Then pos = Len(pStrRsrc) + 1
         pBackGetSize = pos - pStartIndex + 1L
         If pos > 0 Then
             pTmp = Mid$(pStrRsrc, CInt(pStartIndex), CInt(pBackGetSize - 1L))

@@ -44,14 +44,18 @@ Public Class ResourceTests
     <InlineData(":0105E0003BDF", False)>
     <InlineData(":014000003B84", False)>
     Public Sub ChannelPlanAddressMustLieFrom600To3FFF(ByVal record As String, ByVal accepted As Boolean)
-        Dim field = GetType(DWR_S03D_Updater_for_User.My.Resources.Resource1).GetField("resourceMan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-
-        field.SetValue(Nothing, New OneTextResources(":020000040000FA" & vbLf & record & vbLf & ":00000001FF" & vbLf))
-        Try
+        Using New OneResource(":020000040000FA" & vbLf & record & vbLf & ":00000001FF" & vbLf)
             Assert.Equal(accepted, Read_Resource_Channel_Plan(TARGET_DWR_S03D, TYPE_CH_PLAN_CE2138))
-        Finally
-            field.SetValue(Nothing, Nothing)
-        End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChannelPlanReadsALastLineWithoutLineFeed()
+        Using New OneResource(":020000040000FA" & vbLf & ":010620003B9E" & vbLf & ":00000001FF")
+            Assert.True(Read_Resource_Channel_Plan(TARGET_DWR_S03D, TYPE_CH_PLAN_CE2138))
+        End Using
+
+        Assert.Equal(CH_PLAN_CE2138, Array.Find(Eeprom, Function(p) p.PageStartAddress = &H620).data(0))
     End Sub
 
     <Fact>
@@ -68,20 +72,41 @@ Public Class ResourceTests
         Assert.All(last.data.Skip(used), Sub(b) Assert.Equal(&HFFS, b))
     End Sub
 
+    <Fact>
+    Public Sub FpgaImageOfWholePagesGetsNoExtraPage()
+        Using New OneResource(New Byte(511) {})
+            Assert.True(Read_Resource_FPGA_RPD())
+        End Using
+
+        Assert.Equal(2, FlashRom.Length)
+        Assert.Equal(256, FlashRom(1).PageStartAddress)
+    End Sub
+
     ''' <summary>
-    ''' Hands the reader one Intel HEX text under every name.
+    ''' Hands the readers one value under every name until it is disposed.
     ''' </summary>
-    Private Class OneTextResources
+    Private Class OneResource
         Inherits Resources.ResourceManager
+        Implements IDisposable
 
-        Private ReadOnly text As String
+        Private Shared ReadOnly field As Reflection.FieldInfo = GetType(DWR_S03D_Updater_for_User.My.Resources.Resource1).GetField("resourceMan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Private ReadOnly value As Object
 
-        Public Sub New(ByVal text As String)
-            Me.text = text
+        Public Sub New(ByVal value As Object)
+            Me.value = value
+            field.SetValue(Nothing, Me)
         End Sub
 
         Public Overrides Function GetString(ByVal name As String, ByVal culture As Globalization.CultureInfo) As String
-            Return text
+            Return CStr(value)
         End Function
+
+        Public Overrides Function GetObject(ByVal name As String, ByVal culture As Globalization.CultureInfo) As Object
+            Return value
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            field.SetValue(Nothing, Nothing)
+        End Sub
     End Class
 End Class
