@@ -26,19 +26,19 @@ Public Class FrmMain
     Private Sub BtnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUpdate.Click
         Dim readAdr() As Integer = Nothing
         Dim intMsg As Short
-        Dim te As Boolean
+        Dim res As Boolean
 
         BtnUpdate.Enabled = False
         If GetUseComNo(Target, strSelectComPort) = False OrElse GetDestination(strSelectComPort, readAdr) = False Then
             intMsg = MSG_ERR_CONNECT
         Else
             If Target = TARGET_DWR_S03D Then
-                te = CheckDestination_V3(strSelectComPort, readAdr, strSelectDestination)
+                res = CheckDestination_V3(strSelectComPort, readAdr, strSelectDestination)
             Else
-                te = CheckDestination_V2(strSelectComPort, readAdr, strSelectDestination)
+                res = CheckDestination_V2(strSelectComPort, readAdr, strSelectDestination)
             End If
 
-            If te = False Then
+            If res = False Then
                 intMsg = MSG_ERR_DESTINATION
             Else
                 ControlVisibleProgressBar(True)

@@ -202,7 +202,7 @@ Module modDefine
     Public Const STR_DWM_01 As String = "DWM-01"
     Public Const STR_DWR_S02D As String = "DWR-S02D"
     Public Const STR_DWM_02 As String = "DWM-02"
-    Public Const STR_DWT_B01D As String = "DWT-B01N"
+    Public Const STR_DWT_B01N As String = "DWT-B01N"
     Public Const STR_DWM_02N As String = "DWM-02N"
     Public Const STR_DWR_S02DN As String = "DWR-S02DN"
     Public Const STR_DWR_P01DN As String = "DWR-P01DN"
@@ -371,7 +371,7 @@ Module modDefine
     Public Const MODEL_JB_V2 As Short = 3S
 
     Public Const STYLE_BLOCKS As Integer = 1
-    Public Const STYLE_CONTINUOUTS As Integer = 2
+    Public Const STYLE_CONTINUOUS As Integer = 2
     Public Const STYLE_MARQUEE As Integer = 3
 
     ''' <summary>
@@ -397,7 +397,7 @@ Module modDefine
     Public Const MAIN_CPU_PAGE_SIZE As Integer = &H100
 
     Public Const FLASH_TYPE_UNKNOWN As Short = 0
-    Public Const FLASH_XILINX_ As Short = 1
+    Public Const FLASH_XILINX As Short = 1
     Public Const FLASH_ALTERA_EPCS As Short = 2
     Public Const FLASH_ALTERA_EPCQ As Short = 3
     Public Const FLASH_ALTERA_WINBOND As Short = 4

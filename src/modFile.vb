@@ -28,7 +28,7 @@ Module modFile
         Dim ch As Short
         Dim size As Short
         Dim EPword As Integer
-        Dim Msgs As Long
+        Dim ReadIndex As Long
         Dim tmpString, Tmp As String
 
         ' Eeprom always starts with one &HFF page, so the first data record has a page to fill.
@@ -45,7 +45,7 @@ Module modFile
         StartAddress = 0
 
         Tmp = ""
-        Msgs = 1
+        ReadIndex = 1
         Select Case tgt
             Case 14
                 Select Case type
@@ -67,7 +67,7 @@ Module modFile
 
                 ' With LF-only line endings, no line returned by IsReadComplete ends in a CR.
                 tmpString = tmpString.Replace(ControlChars.CrLf, ControlChars.Lf)
-                Do While Not IsReadComplete(tmpString, Tmp, Msgs, ReadRequestByteCount)
+                Do While Not IsReadComplete(tmpString, Tmp, ReadIndex, ReadRequestByteCount)
 
                     ' The record type sits at characters 8 and 9 of ":LLAAAATT". The trailing "&"
                     ' makes Val read a Long, so "FFFF" gives 65535, not -1.
@@ -173,7 +173,7 @@ Read_Resource_Channel_PlanErr:
         Dim ch As Short
         Dim size As Short
         Dim tmpString, Tmp As String
-        Dim Msgs As Long
+        Dim ReadIndex As Long
 
         On Error GoTo Read_Resource_CPU_Err
 
@@ -195,7 +195,7 @@ Read_Resource_Channel_PlanErr:
         StartAddress = 0
 
         Tmp = ""
-        Msgs = 1
+        ReadIndex = 1
         Select Case tgt
             Case 14
                 Select Case type
@@ -209,7 +209,7 @@ Read_Resource_Channel_PlanErr:
 
                 tmpString = tmpString.Replace(ControlChars.CrLf, ControlChars.Lf)
 
-                Do While Not IsReadComplete(tmpString, Tmp, Msgs, ReadRequestByteCount)
+                Do While Not IsReadComplete(tmpString, Tmp, ReadIndex, ReadRequestByteCount)
 
                     size = CShort(Val("&H" & Mid$(Tmp, 8, 2) & "&"))
                     Select Case size

@@ -32,7 +32,7 @@ Module modRegistry
         Dim i As Integer
         Dim com As Integer
         Dim Index As Integer
-        Dim erg As Boolean = False
+        Dim res As Boolean = False
         Dim Value
         Dim ComputerName As String = "."
         Dim WMIService
@@ -51,8 +51,8 @@ Module modRegistry
         Dim TmpName As String = ""
         Dim TmpPort As String = ""
         Dim Entry As String = ""
-        Dim Keyword_S As String = ""
-        Dim Keyword_E As String = ""
+        Dim Keyword_Vid As String = ""
+        Dim Keyword_Pid As String = ""
         Dim DeviceType As String = ""
 
         ' tgt 5 and 6 search twice: first for the extension PID, then for the normal PID.
@@ -95,12 +95,12 @@ Module modRegistry
                     ' no error handler here, the exception reaches the caller.
                     Index = Entry.IndexOf("VID_")
                     If Index <> -1 Then
-                        Keyword_S = Entry.Substring(Index, 8)
-                        If Keyword_S = STR_VID_SONY_DWX Then
+                        Keyword_Vid = Entry.Substring(Index, 8)
+                        If Keyword_Vid = STR_VID_SONY_DWX Then
                             Index = Entry.IndexOf("PID_")
                             If Index <> -1 Then
-                                Keyword_E = Entry.Substring(Index, 8)
-                                If Keyword_E = DeviceType Then
+                                Keyword_Pid = Entry.Substring(Index, 8)
+                                If Keyword_Pid = DeviceType Then
                                     ' For a Name of "USB Serial Device (COM5)", Index points at
                                     ' "(" and com at ")". Substring(Index + 1, com - Index - 1)
                                     ' then yields "COM5".
@@ -108,7 +108,7 @@ Module modRegistry
                                     com = TmpName.IndexOf(")", Index)
                                     TmpPort = TmpName.Substring(Index + 1, com - Index - 1)
                                     pStrComPort = TmpPort
-                                    erg = True
+                                    res = True
                                     ' The first match wins, so with several units attached the WMI
                                     ' enumeration order decides which port is used.
                                     Exit For
@@ -117,7 +117,7 @@ Module modRegistry
                         End If
                     End If
                 Next
-                If erg = True Then
+                If res = True Then
                     Exit For
                 End If
             Next i
@@ -155,17 +155,17 @@ Module modRegistry
 
                 Index = Entry.IndexOf("VID_")
                 If Index <> -1 Then
-                    Keyword_S = Entry.Substring(Index, 8)
-                    If Keyword_S = STR_VID_SONY_DWX Then
+                    Keyword_Vid = Entry.Substring(Index, 8)
+                    If Keyword_Vid = STR_VID_SONY_DWX Then
                         Index = Entry.IndexOf("PID_")
                         If Index <> -1 Then
-                            Keyword_E = Entry.Substring(Index, 8)
-                            If Keyword_E = DeviceType Then
+                            Keyword_Pid = Entry.Substring(Index, 8)
+                            If Keyword_Pid = DeviceType Then
                                 Index = TmpName.IndexOf("(COM")
                                 com = TmpName.IndexOf(")", Index)
                                 TmpPort = TmpName.Substring(Index + 1, com - Index - 1)
                                 pStrComPort = TmpPort
-                                erg = True
+                                res = True
                                 Exit For
                             End If
                         End If
@@ -174,7 +174,7 @@ Module modRegistry
             Next
         End If
 
-        GetUseComNo = erg
+        GetUseComNo = res
 
     End Function
 End Module

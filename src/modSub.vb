@@ -29,30 +29,30 @@ Err_GetDestination:
         Dim i As Integer
         Dim n As Integer
 
-        Dim te As Boolean
+        Dim res As Boolean
 
         Dim tmpDestination() As Byte
 
         n = UBound(readAdr)
 
         CheckDestination_V2 = False
-        te = False
+        res = False
 
         ReDim tmpDestination(n)
-        On Error GoTo Err_CheckDay
+        On Error GoTo Err_CheckDestination_V2
 
         ' Stops at n - 1, so the last element is never read. For example, with UBound 3, indices
         ' 0..2 are read.
         For i = 0 To (n - 1)
             If SubSendReadEepromPage_Destination_V2(TargetType, readAdr(i), tmpDestination(i)) = True Then
-                te = True
+                res = True
             Else
-                te = False
+                res = False
                 Exit For
             End If
         Next i
 
-        If te = True Then
+        If res = True Then
             Select Case tmpDestination(0)
 
                 Case MODEL_WL_V2
@@ -74,7 +74,7 @@ Err_GetDestination:
 
         Exit Function
 
-Err_CheckDay:
+Err_CheckDestination_V2:
         CheckDestination_V2 = False
         Exit Function
     End Function
@@ -83,15 +83,15 @@ Err_CheckDay:
     ''' pStrDestination is left unchanged for an unknown byte.
     ''' </summary>
     Public Function CheckDestination_V3(ByVal strPortName As String, ByVal readAdr() As Integer, ByRef pStrDestination As String) As Boolean
-        Dim te As Boolean
+        Dim res As Boolean
         Dim adr As Integer
         Dim tmpDestination As Byte
 
-        te = False
+        res = False
 
         adr = 1568
         If SubSendReadEepromPage_Destination_V3(TargetType, adr, tmpDestination) = True Then
-            te = True
+            res = True
         End If
 
         ' This runs even if the read failed. A known byte still sets pStrDestination, but the
@@ -113,10 +113,10 @@ Err_CheckDay:
             Case 148
                 pStrDestination = "UC90"
             Case Else
-                te = False
+                res = False
         End Select
 
-        CheckDestination_V3 = te
+        CheckDestination_V3 = res
     End Function
 
     ''' <summary>
@@ -148,19 +148,19 @@ Err_ReWrite_MainCPU:
     ''' </summary>
     Private Function is_OK_ComPort(ByVal strTmpPortName() As String, ByVal strRegValue() As String, ByRef pIndex As Integer) As Boolean
         Dim i, j As Integer
-        Dim n As Boolean = False
+        Dim res As Boolean = False
         On Error GoTo Err_is_OK_ComPort
         For i = 0 To UBound(strTmpPortName)
             For j = 0 To UBound(strRegValue)
                 If strTmpPortName(i) = strRegValue(j) Then
-                    n = True
+                    res = True
                     pIndex = i
-                    is_OK_ComPort = n
+                    is_OK_ComPort = res
                     Exit Function
                 End If
             Next j
         Next i
-        is_OK_ComPort = n
+        is_OK_ComPort = res
         Exit Function
 Err_is_OK_ComPort:
         is_OK_ComPort = False
