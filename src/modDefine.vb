@@ -159,7 +159,7 @@ Module modDefine
     Public Const TARGET_DWR_P01DN As Short = 12S
     Public Const TARGET_DWM_03N As Short = 13S
     ''' <summary>
-    ''' The readers in modFile test the literal 14, so renumbering this breaks them.
+    ''' The readers in modFile accept this target alone.
     ''' </summary>
     Public Const TARGET_DWR_S03D As Short = 14S
 
@@ -375,8 +375,8 @@ Module modDefine
     Public Const STYLE_MARQUEE As Integer = 3
 
     ''' <summary>
-    ''' Same lower bounds (&amp;H200, &amp;H600) that Read_Resource_Channel_Plan checks with
-    ''' literals.
+    ''' The lower bounds (&amp;H200, &amp;H600) that Read_Resource_Channel_Plan checks a record's
+    ''' address against.
     ''' </summary>
     Public Const EEP_CH_PLAN_ADR As Integer = &H200
     Public Const EEP_CH_PLAN_ADR_DWR_S03D As Integer = &H600
@@ -391,7 +391,7 @@ Module modDefine
 
     Public Const MAIN_CPU_APL_SIZE_MAX As Integer = &H1E0
     ''' <summary>
-    ''' 256 bytes. Read_Resource_CPU uses 256 and 255 as literals, so changing this alone breaks the
+    ''' 256 bytes. Read_Resource_FPGA_RPD uses 256 and 255 as literals, so changing this alone breaks the
     ''' page layout.
     ''' </summary>
     Public Const MAIN_CPU_PAGE_SIZE As Integer = &H100
@@ -430,8 +430,8 @@ Module modDefine
 
 
     ''' <summary>
-    ''' Inclusive top addresses (&amp;HFFF = 4095). They equal the upper limits
-    ''' Read_Resource_Channel_Plan checks with literals.
+    ''' Inclusive top addresses (&amp;HFFF = 4095): the upper limits that
+    ''' Read_Resource_Channel_Plan checks.
     ''' </summary>
     Public Const MAX_V1_TX_EEPROM_SIZE As Integer = &HFFF
     Public Const MAX_V2_TX_EEPROM_SIZE As Integer = &H1FFF

@@ -47,7 +47,7 @@ Module modFile
         Tmp = ""
         ReadIndex = 1
         Select Case tgt
-            Case 14
+            Case TARGET_DWR_S03D
                 Select Case type
                     Case TYPE_CH_PLAN_CE2138
                         tmpString = My.Resources.Resource1.Channel_Plan_CE2138__V3_190702A
@@ -85,15 +85,15 @@ Module modFile
                             CurrentAddress = CInt(Val("&H" & Mid$(Tmp, 4, 4) & "&"))   'current address
                             'Check Throw current address.
                             If tgt = TARGET_DWT_B01 Or tgt = TARGET_DWT_P01 Or tgt = TARGET_DWR_S01D Or tgt = TARGET_DWR_S02D Then
-                                If CurrentAddress < &H200 Or CurrentAddress > &HFFF Then    'older than "0200h" or newer than "0FFFh"?
+                                If CurrentAddress < EEP_CH_PLAN_ADR Or CurrentAddress > MAX_V1_TX_EEPROM_SIZE Then    'older than "0200h" or newer than "0FFFh"?
                                     Return False 'Out of range.
                                 End If
                             ElseIf tgt = TARGET_DWR_S03D Then
-                                If CurrentAddress < &H600 Or CurrentAddress > &H3FFF Then    'older than "0600h" or newer than "3FFFh"?
+                                If CurrentAddress < EEP_CH_PLAN_ADR_DWR_S03D Or CurrentAddress > MAX_V3_TX_EEPROM_SIZE Then    'older than "0600h" or newer than "3FFFh"?
                                     Return False 'Out of range.
                                 End If
                             Else
-                                If CurrentAddress < &H200 Or CurrentAddress > &H1FFF Then    'older than "0200h" or newer than "1FFFh"?
+                                If CurrentAddress < EEP_CH_PLAN_ADR Or CurrentAddress > MAX_V2_TX_EEPROM_SIZE Then    'older than "0200h" or newer than "1FFFh"?
                                     Return False 'Out of range.
                                 End If
                             End If
@@ -136,15 +136,15 @@ Module modFile
                             If tgt = TARGET_DWT_B01 Or tgt = TARGET_DWT_P01 Or tgt = TARGET_DWR_S01D Or tgt = TARGET_DWR_S02D Then
                                 ' When the last address went past the device limit, the final page
                                 ' entry is removed.
-                                If CurrentAddress > &HFFF Then '>DWR-S02D Chanel Changer 0512
+                                If CurrentAddress > MAX_V1_TX_EEPROM_SIZE Then '>DWR-S02D Chanel Changer 0512
                                     ReDim Preserve Eeprom(UBound(Eeprom) - 1)
                                 End If
                             ElseIf tgt = TARGET_DWR_S03D Then
-                                If CurrentAddress > &H3FFF Then  '2018-03-23 Add CH Map
+                                If CurrentAddress > MAX_V3_TX_EEPROM_SIZE Then  '2018-03-23 Add CH Map
                                     ReDim Preserve Eeprom(UBound(Eeprom) - 1)
                                 End If
                             Else  '2018-03-23 Add CH Map
-                                If CurrentAddress > &H1FFF Then  '2018-03-23 Add CH Map
+                                If CurrentAddress > MAX_V2_TX_EEPROM_SIZE Then  '2018-03-23 Add CH Map
                                     ReDim Preserve Eeprom(UBound(Eeprom) - 1)
                                 End If
                             End If
@@ -197,7 +197,7 @@ Read_Resource_Channel_PlanErr:
         Tmp = ""
         ReadIndex = 1
         Select Case tgt
-            Case 14
+            Case TARGET_DWR_S03D
                 Select Case type
                     Case TYPE_MAIN_CPU 'Main Cpu
                         tmpString = My.Resources.Resource1.DWR_S03D_CPU_V1_10_201222A
@@ -224,20 +224,20 @@ Read_Resource_Channel_PlanErr:
                             CurrentAddress = CInt(Val("&H" & Mid$(Tmp, 4, 4) & "&") + OffsetAddress)    'current address
                             For size = 0 To ch - 1
                                 'If over pagedata buffer size. Add pagedata array.
-                                While UBound(FlashRom) < (CurrentAddress \ 256)
+                                While UBound(FlashRom) < (CurrentAddress \ MAIN_CPU_PAGE_SIZE)
 
                                     ReDim Preserve FlashRom(FlashRom.Length)
                                     FlashRom(UBound(FlashRom)).Initialize()
                                     ReDim Preserve ReadFlashRom(ReadFlashRom.Length)
                                     ReadFlashRom(UBound(ReadFlashRom)).Initialize()
-                                    For i As Short = 0 To 255
+                                    For i As Short = 0 To MAIN_CPU_PAGE_SIZE - 1
                                         FlashRom(UBound(FlashRom)).data(i) = CShort(&HFF)
                                         ReadFlashRom(UBound(ReadFlashRom)).data(i) = CShort(&HFF)   '2018-05-07 Fix Erase none read cpu data bug
                                     Next
-                                    FlashRom(UBound(FlashRom)).PageStartAddress = UBound(FlashRom) * 256
-                                    ReadFlashRom(UBound(ReadFlashRom)).PageStartAddress = UBound(ReadFlashRom) * 256 '2018-05-07 Fix Erase none read cpu data bug
+                                    FlashRom(UBound(FlashRom)).PageStartAddress = UBound(FlashRom) * MAIN_CPU_PAGE_SIZE
+                                    ReadFlashRom(UBound(ReadFlashRom)).PageStartAddress = UBound(ReadFlashRom) * MAIN_CPU_PAGE_SIZE '2018-05-07 Fix Erase none read cpu data bug
                                 End While
-                                FlashRom(CurrentAddress \ 256).data(CurrentAddress Mod 256) = CShort(Val("&H" & Mid$(Tmp, 10 + size * 2, 2) & "&"))
+                                FlashRom(CurrentAddress \ MAIN_CPU_PAGE_SIZE).data(CurrentAddress Mod MAIN_CPU_PAGE_SIZE) = CShort(Val("&H" & Mid$(Tmp, 10 + size * 2, 2) & "&"))
 
                                 CurrentAddress += 1
                             Next

@@ -26,49 +26,49 @@ Module modMsg
             ' Each version in these completion notices also appears in the code 11 and code 103
             ' texts, so all three must change together. For example, code 123 says 1.10, as do the
             ' TargetType texts for the same model.
-            Case 110
+            Case MSG_COMPLETE_DWT_B01
                 strBoxText = "Firmware of " & "DWT-B01" & " was updated to 1.20." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWT-B01" & "."
                 style = MsgBoxStyle.Information
-            Case 111
+            Case MSG_COMPLETE_DWR_S01D
                 strBoxText = "Firmware of " & "DWR-S01D" & " was updated to 1.12." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWR-S01D" & "."
                 style = MsgBoxStyle.Information
-            Case 112
+            Case MSG_COMPLETE_DWT_P01
                 strBoxText = "Firmware of " & "DWT-P01" & " was updated to 1.20." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWT-P01" & "."
                 style = MsgBoxStyle.Information
-            Case 113
+            Case MSG_COMPLETE_DWM_01
                 strBoxText = "Firmware of " & "DWM-01" & " was updated to 1.10." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWM-01" & "."
                 style = MsgBoxStyle.Information
-            Case 114
+            Case MSG_COMPLETE_DWT_B01_E
                 strBoxText = "Firmware of " & "DWT-B01" & " was updated to 2.10." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWT-B01" & "."
                 style = MsgBoxStyle.Information
-            Case 115
+            Case MSG_COMPLETE_DWT_P01_E
                 strBoxText = "Firmware of " & "DWT-P01" & " was updated to 2.10." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWT-P01" & "."
                 style = MsgBoxStyle.Information
-            Case 116
+            Case MSG_COMPLETE_DWR_S02D
                 strBoxText = "Firmware of " & "DWR-S02D" & " was updated to 1.02." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWR-S02D" & "."
                 style = MsgBoxStyle.Information
-            Case 117
+            Case MSG_COMPLETE_DWM_02
                 strBoxText = "Firmware of " & "DWM-02" & " was updated to 1.01." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWM-02" & "."
                 style = MsgBoxStyle.Information
-            Case 121
+            Case MSG_COMPLETE_DWR_P01DN
                 strBoxText = "Firmware of " & "DWR-P01DN" & " was updated to 1.19." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWR-P01DN" & "."
                 style = MsgBoxStyle.Information
-            Case 123
+            Case MSG_COMPLETE_DWR_S03D
                 strBoxText = "Firmware of " & "DWR-S03D" & " was updated to 1.10." & vbCrLf
                 strBoxText = strBoxText & "Please confirm a version from a VERSION menu of " & "DWR-S03D" & "."
                 style = MsgBoxStyle.Information
 
             ' If TargetType matches none of these constants, the box is shown with empty text.
-            Case 11
+            Case MSG_VERSION
                 Select Case TargetType
                     Case MODEL_DWT_B01
                         strBoxText = "Version 1.20 Updater for DWT-B01 Version 1.XX unit." & vbCrLf & vbCrLf
@@ -94,7 +94,7 @@ Module modMsg
                 ' OkOnly equals 0, the same as the default style, so the box shows a single OK
                 ' button.
                 style = MsgBoxStyle.OkOnly
-            Case 100
+            Case MSG_ERR_CONNECT
                 strBoxText = "Please identify connection between "
                 Select Case TargetType
                     Case MODEL_DWT_B01
@@ -118,10 +118,10 @@ Module modMsg
                 strBoxText = strBoxText & " and PC." + vbCrLf
                 strBoxText = strBoxText & "Or please install USB driver."
                 style = MsgBoxStyle.Critical
-            Case 101
+            Case MSG_ERR_DESTINATION
                 strBoxText = "Unknown destination was detected."
                 style = MsgBoxStyle.Critical
-            Case 102
+            Case MSG_ERR_UPDATE
                 strBoxText = "An error occurred during update. After rebooting "
                 Select Case TargetType
                     Case MODEL_DWT_B01
@@ -143,7 +143,7 @@ Module modMsg
                 End Select
                 strBoxText = strBoxText + ", please update it again."
                 style = MsgBoxStyle.Critical
-            Case 103
+            Case MSG_VERSION_DETAIL
                 Select Case TargetType
                     Case MODEL_DWT_B01
                         strBoxText = "DWT-B01 Version 1.20/2.10 Updater" & vbCrLf & vbCrLf

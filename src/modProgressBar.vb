@@ -12,11 +12,11 @@ Module modProgressBar
     ''' </summary>
     Public Sub ControlBarStyleProgressBar(ByVal style As Integer)
         Select Case style
-            Case 1
+            Case STYLE_BLOCKS
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Blocks
-            Case 2
+            Case STYLE_CONTINUOUS
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Continuous
-            Case 3
+            Case STYLE_MARQUEE
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Marquee
         End Select
     End Sub

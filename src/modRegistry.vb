@@ -56,29 +56,29 @@ Module modRegistry
         Dim DeviceType As String = ""
 
         ' tgt 5 and 6 search twice: first for the extension PID, then for the normal PID.
-        If ((tgt = 5) Or (tgt = 6)) Then
+        If ((tgt = TARGET_DWT_B01_E) Or (tgt = TARGET_DWT_P01_E)) Then
             '   for USB-B, USB-P
             For i = 0 To 1
                 Select Case i
                     Case 0
                         '   Extensions
                         Select Case tgt
-                            Case 5
+                            Case TARGET_DWT_B01_E
                                 DeviceType = STR_PID_DWT_B01_E
-                            Case 6
+                            Case TARGET_DWT_P01_E
                                 DeviceType = STR_PID_DWT_P01_E
                         End Select
                     Case 1
                         '   Normal
                         Select Case tgt
-                            Case 5
+                            Case TARGET_DWT_B01_E
                                 ' TmpTarget switches to 1 or 3 when the second pass starts, which
                                 ' happens only if the first pass found nothing. It stays switched
                                 ' even if the second pass also finds nothing.
-                                TmpTarget = 1
+                                TmpTarget = TARGET_DWT_B01
                                 DeviceType = STR_PID_DWT_B01
-                            Case 6
-                                TmpTarget = 3
+                            Case TARGET_DWT_P01_E
+                                TmpTarget = TARGET_DWT_P01
                                 DeviceType = STR_PID_DWT_P01
                         End Select
                 End Select
@@ -125,25 +125,25 @@ Module modRegistry
             ' An unlisted tgt leaves DeviceType empty. No 8-character PID can equal it, so the
             ' function returns False.
             Select Case tgt
-                Case 2
+                Case TARGET_DWR_S01D
                     DeviceType = STR_PID_DWR_S01D
-                Case 4
+                Case TARGET_DWM_01
                     DeviceType = STR_PID_DWM_01
-                Case 7
+                Case TARGET_DWR_S02D
                     DeviceType = STR_PID_DWR_S02D
-                Case 8
+                Case TARGET_DWM_02
                     DeviceType = STR_PID_DWM_02
-                Case 9
+                Case TARGET_DWT_B01N
                     DeviceType = STR_PID_DWT_B01_N
-                Case 10
+                Case TARGET_DWM_02N
                     DeviceType = STR_PID_DWM_02_N
-                Case 11
+                Case TARGET_DWR_S02DN
                     DeviceType = STR_PID_DWR_S02D_N
-                Case 12
+                Case TARGET_DWR_P01DN
                     DeviceType = STR_PID_DWR_P01D_N
-                Case 13
+                Case TARGET_DWM_03N
                     DeviceType = STR_PID_DWM_03_N
-                Case 14
+                Case TARGET_DWR_S03D
                     DeviceType = STR_PID_DWR_S03D
             End Select
             For Each Item In Items

@@ -56,15 +56,15 @@ Err_GetDestination:
             Select Case tmpDestination(0)
 
                 Case MODEL_WL_V2
-                    pStrDestination = "WL"
+                    pStrDestination = STR_WL
                 Case MODEL_WM_V2
-                    pStrDestination = "WM"
+                    pStrDestination = STR_WM
                 Case MODEL_WH_V2
-                    pStrDestination = "WH"
+                    pStrDestination = STR_WH
                 Case MODEL_1_2G_V2
-                    pStrDestination = "1.2G"
+                    pStrDestination = STR_1_2G
                 Case MODEL_JB_V2
-                    pStrDestination = "JB"
+                    pStrDestination = STR_JB
                 Case Else
                     CheckDestination_V2 = False
                     Exit Function
@@ -97,21 +97,21 @@ Err_CheckDestination_V2:
         ' This runs even if the read failed. A known byte still sets pStrDestination, but the
         ' result stays False.
         Select Case tmpDestination
-            Case 114
-                pStrDestination = "1.2G"
-            Case 3
-                pStrDestination = "JB"
-            Case 59
-                pStrDestination = "CE2138"
-            Case 60
-                pStrDestination = "CE3351"
-            Case 145
-                pStrDestination = "U1438"
-            Case 147
-                pStrDestination = "UC90"
+            Case CH_PLAN_1_2G
+                pStrDestination = STR_1_2G
+            Case CH_PLAN_JB
+                pStrDestination = STR_JB
+            Case CH_PLAN_CE2138
+                pStrDestination = STR_CE2138
+            Case CH_PLAN_CE3351
+                pStrDestination = STR_CE3351
+            Case CH_PLAN_U1438
+                pStrDestination = STR_U1438
+            Case CH_PLAN_UC90
+                pStrDestination = STR_UC90
             ' Both 147 and 148 map to the same name.
-            Case 148
-                pStrDestination = "UC90"
+            Case CH_PLAN_UC90_W
+                pStrDestination = STR_UC90
             Case Else
                 res = False
         End Select
