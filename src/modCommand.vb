@@ -69,7 +69,7 @@ Module modCommand
 
         ' The unit leaves the port while it starts its boot loader, so the port is opened again.
         PutProgressBarMsg("Starting the boot loader...")
-        If SubSendCommand(New Byte() {CByte(ENTER_BOOT_LOADER)}, 2) = False Then
+        If SubSendCommand(New Byte() {ENTER_BOOT_LOADER}, 2) = False Then
             Exit Function
         End If
         PortClose()
@@ -121,7 +121,7 @@ Module modCommand
         Next
 
         PutProgressBarMsg("Applying...")
-        If SubSendCommand(New Byte() {CByte(ENTER_APPLY)}, 2) = False Then
+        If SubSendCommand(New Byte() {ENTER_APPLY}, 2) = False Then
             Exit Function
         End If
 

@@ -231,8 +231,8 @@ Read_Resource_Channel_PlanErr:
                                     ReDim Preserve ReadFlashRom(ReadFlashRom.Length)
                                     ReadFlashRom(UBound(ReadFlashRom)).Initialize()
                                     For i As Short = 0 To MAIN_CPU_PAGE_SIZE - 1
-                                        FlashRom(UBound(FlashRom)).data(i) = CShort(&HFF)
-                                        ReadFlashRom(UBound(ReadFlashRom)).data(i) = CShort(&HFF)   '2018-05-07 Fix Erase none read cpu data bug
+                                        FlashRom(UBound(FlashRom)).data(i) = &HFF
+                                        ReadFlashRom(UBound(ReadFlashRom)).data(i) = &HFF   '2018-05-07 Fix Erase none read cpu data bug
                                     Next
                                     FlashRom(UBound(FlashRom)).PageStartAddress = UBound(FlashRom) * MAIN_CPU_PAGE_SIZE
                                     ReadFlashRom(UBound(ReadFlashRom)).PageStartAddress = UBound(ReadFlashRom) * MAIN_CPU_PAGE_SIZE '2018-05-07 Fix Erase none read cpu data bug

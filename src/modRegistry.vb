@@ -33,7 +33,6 @@ Module modRegistry
         Dim com As Integer
         Dim Index As Integer
         Dim res As Boolean = False
-        Dim Value
         Dim ComputerName As String = "."
         Dim WMIService
         Dim Items
@@ -45,8 +44,6 @@ Module modRegistry
         'Gather all entries that are entities of 'Win32_PnPEntity', with the
         'correct Class GUID and a Name like '%(COM%)'
         Items = WMIService.ExecQuery("Select * from Win32_PNPEntity Where (ClassGuid = '{4D36E978-E325-11CE-BFC1-08002BE10318}') and (Name like '%(COM%)')")
-
-        Dim n As Integer = Items.Count()
 
         Dim TmpName As String = ""
         Dim TmpPort As String = ""
@@ -86,8 +83,7 @@ Module modRegistry
                 For Each Item In Items
                     TmpName = Item.Name
 
-                    Value = Item.DeviceID
-                    Entry = Value.ToString()
+                    Entry = Item.DeviceID.ToString()
 
 
                     ' Substring(Index, 8) takes the four characters of the prefix plus four hex
@@ -149,8 +145,7 @@ Module modRegistry
             For Each Item In Items
                 TmpName = Item.Name
 
-                Value = Item.DeviceID
-                Entry = Value.ToString()
+                Entry = Item.DeviceID.ToString()
 
 
                 Index = Entry.IndexOf("VID_")

@@ -43,7 +43,7 @@ Err_PortOpen:
         On Error GoTo Err_PortOpen2
 
         With FrmMain
-            .SerialPort1.PortName = CStr(strPortName)
+            .SerialPort1.PortName = strPortName
             .SerialPort1.BaudRate = 38400
             .SerialPort1.Parity = IO.Ports.Parity.None
             .SerialPort1.StopBits = IO.Ports.StopBits.One

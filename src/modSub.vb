@@ -6,7 +6,7 @@ Module modSub
         On Error GoTo Err_GetDestination
 
         GetDestination = False
-        If PortOpen2(CStr(pStrPortName)) = True Then
+        If PortOpen2(pStrPortName) = True Then
             If SubSendReadEepromPage_Address(TargetType, FIX_DESTINATION_ADR, pReadAdr) Then
                 GetDestination = True
             Else
@@ -124,7 +124,6 @@ Err_CheckDestination_V2:
     ''' </summary>
     Public Function ReWrite_MainCPU(ByVal tgt As Short) As Boolean
         Dim mainCpuRes As Short = FRM_SEL_CANCEL
-        Dim strCpId As String = ""
 
         On Error GoTo Err_ReWrite_MainCPU
 
