@@ -7,9 +7,9 @@ Module modCommand
     Public Const COM_NAK As Byte = &H15
     Public Const COM_CR As Byte = &HD
 
-    Private Const CMD_ERASE As Byte = &H45
-    Private Const CMD_WRITE_PAGE As Byte = &H57
-    Private Const CMD_READ_PAGE As Byte = &H52
+    Public Const CMD_ERASE As Byte = &H45
+    Public Const CMD_WRITE_PAGE As Byte = &H57
+    Public Const CMD_READ_PAGE As Byte = &H52
 
     ''' <summary>
     ''' Reads the 16-bit address words from the EEPROM page at adr into pReadAdr, the &amp;HFFFF

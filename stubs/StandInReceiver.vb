@@ -62,18 +62,18 @@ Public Class StandInReceiver
             End If
             Dim isPage As Boolean = adr Mod MAIN_CPU_PAGE_SIZE = 0 And adr < flash.Length
 
-            If frame(0) = &H45 And frame.Length = 1 Then
+            If frame(0) = CMD_ERASE And frame.Length = 1 Then
                 For i As Integer = 0 To UBound(flash)
                     flash(i) = &HFF
                 Next
                 Return Ack(Nothing, 0, 0)
-            ElseIf frame(0) = &H57 And frame.Length = 4 + MAIN_CPU_PAGE_SIZE And isPage Then
+            ElseIf frame(0) = CMD_WRITE_PAGE And frame.Length = 4 + MAIN_CPU_PAGE_SIZE And isPage Then
                 ' Flash bits only go from 1 to 0: a page that was not erased keeps its zeros.
                 For i As Integer = 0 To MAIN_CPU_PAGE_SIZE - 1
                     flash(adr + i) = flash(adr + i) And frame(4 + i)
                 Next
                 Return Ack(Nothing, 0, 0)
-            ElseIf frame(0) = &H52 And frame.Length = 4 And isPage Then
+            ElseIf frame(0) = CMD_READ_PAGE And frame.Length = 4 And isPage Then
                 Return Ack(flash, adr, MAIN_CPU_PAGE_SIZE)
             ElseIf frame(0) = ENTER_APPLY And frame.Length = 1 Then
                 bootLoader = False
