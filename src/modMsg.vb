@@ -162,10 +162,10 @@ Module modMsg
                     Case MODEL_DWR_S03D
                         strBoxText = "DWR-S03D Version 1.10 Updater" & vbCrLf & vbCrLf
                 End Select
-                ' The GUI version and date are fixed literals. Nothing derives them from the
+                ' The GUI version and date are constants of modDefine. Nothing derives them from the
                 ' assembly, so they are edited by hand.
-                strBoxText = strBoxText & "GUI Version: 1.10" & vbCrLf & vbCrLf
-                strBoxText = strBoxText & "Date: 201224A" & vbCrLf & vbCrLf
+                strBoxText = strBoxText & "GUI Version: " & STR_GUI_VERSION & vbCrLf & vbCrLf
+                strBoxText = strBoxText & "Date: " & STR_VER_DATE & vbCrLf & vbCrLf
                 strBoxText = strBoxText & "Destination: " & strSelectDestination & vbCrLf & vbCrLf
                 strBoxText = strBoxText + "COM Port: "
                 ' An empty port name is shown as the word Nothing rather than as blank text.
